@@ -63,7 +63,7 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
 
         If (DataTable.Rows.Count = 0) Then
             System.Web.HttpContext.Current.Session("FunctionCall") = "Page = " + Page.Request.Url.AbsolutePath + ", Method = " + System.Reflection.MethodBase.GetCurrentMethod().Name.ToString()
-            Response.Redirect("/error/recordnotfound.aspx", False)
+            Response.Redirect("/error/recordnotfound.aspx", True)
         Else
             For Each Row As DataRow In DataTable.Rows
                 FQDN.Text = Row("FQDN").ToString()

@@ -7,6 +7,7 @@ Imports Telerik.Web.UI
 Namespace ASP
 Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
     Inherits Global.admin_passwordresetportal_securitygroups_queryadmembers
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared initialized As Boolean
     Private Shared fileDependencies As Object
@@ -92,7 +93,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildlitHead() As Literal
         Dim literalControl As New Literal()
-        litHead = literalControl
+        MyBase.litHead = literalControl
         literalControl.ID = "litHead"
         Return literalControl
     End Function
@@ -185,7 +186,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildHead1() As HtmlHead
         Dim head As New HtmlHead("head")
-        Head1 = head
+        MyBase.Head1 = head
         head.ID = "Head1"
         Dim link As HtmlLink = BuildStyleSheetLink()
         Dim scripts As LiteralControl
@@ -255,7 +256,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildImage2() As System.Web.UI.WebControls.Image
         Dim titleImage As New System.Web.UI.WebControls.Image()
-        Image2 = titleImage
+        MyBase.Image2 = titleImage
         titleImage.ApplyStyleSheetSkin(Me)
         titleImage.ID = "Image2"
         titleImage.ImageUrl = "~/images/black-user-accounts-16.png"
@@ -311,7 +312,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildCloseButton() As LinkButton
         Dim button As New LinkButton()
-        CloseButton = button
+        MyBase.CloseButton = button
         button.ApplyStyleSheetSkin(Me)
         button.ID = "CloseButton"
         button.CssClass = "stLink2"
@@ -374,7 +375,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildFQDN() As TextBox
         Dim textBox As New TextBox()
-        FQDN = textBox
+        MyBase.FQDN = textBox
         textBox.ApplyStyleSheetSkin(Me)
         textBox.ID = "FQDN"
         CType(textBox, IAttributeAccessor).SetAttribute("style", "display: none;")
@@ -388,7 +389,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildDomainControllerFQDN() As TextBox
         Dim textBox As New TextBox()
-        DomainControllerFQDN = textBox
+        MyBase.DomainControllerFQDN = textBox
         textBox.ApplyStyleSheetSkin(Me)
         textBox.ID = "DomainControllerFQDN"
         CType(textBox, IAttributeAccessor).SetAttribute("style", "display: none;")
@@ -402,7 +403,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function Buildform1() As HtmlForm
         Dim form As New HtmlForm()
-        form1 = form
+        MyBase.form1 = form
         form.ID = "form1"
         Dim formStart As LiteralControl = BuildFormStart()
         Dim domainControllerBox As TextBox
