@@ -126,7 +126,8 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
                             If (strNetBiosDomain = "") Then
                                 ' Fallback value is already "domain\account" in lower case, for
                                 ' example "CORP" and "JSmith" give "corp\jsmith".
-                                strNetBiosDomain = LCase(GetUsersNetBIOSDomain(FQDN) & "\" & Usr.SamAccountName)
+                                strNetBiosDomain = GetUsersNetBIOSDomain(FQDN)
+                                If (strNetBiosDomain <> "") Then strNetBiosDomain = LCase(strNetBiosDomain & "\" & Usr.SamAccountName)
                             End If
 
                             Dim Member As New RadListBoxItem(strDisplayName, strEmailAddress)
@@ -147,9 +148,14 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
                         ' stops on the return to A.
                         If Not (Common.QueryValueExistsInDataTable(SecurityGroupProcessed, "ObjectSID", Principal.Sid.Value)) Then
                             ' The nested group may live in another domain, so its FQDN is taken
-                            ' from its distinguished name.
-                            FQDN = PasswordResetPortal.ActiveDirectory.GetDomainFQDN(Principal.DistinguishedName)
-                            QuerySecurityGroupMembership(Principal.Name, FQDN, DomainControllerFQDN, Principal.Sid.Value)
+                            ' from its distinguished name, and its domain controller from that
+                            ' domain's row ("" where none is configured).
+                            Dim strNestedFQDN As String = PasswordResetPortal.ActiveDirectory.GetDomainFQDN(Principal.DistinguishedName)
+                            Dim strNestedDomainControllerFQDN As String = ""
+                            For Each Row As DataRow In AllDomainsDataTable.Rows
+                                If (Row("FQDN").ToString().Equals(strNestedFQDN, StringComparison.OrdinalIgnoreCase)) Then strNestedDomainControllerFQDN = Row("DomainControllerFQDN").ToString()
+                            Next
+                            QuerySecurityGroupMembership(Principal.Name, strNestedFQDN, strNestedDomainControllerFQDN, Principal.Sid.Value)
                         End If
 
 
@@ -159,6 +165,7 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
 
             End If
 
+            Context.Dispose()
             AllDomainsDataTable.Dispose()
 
         Catch ex As Exception

@@ -23,7 +23,10 @@ Namespace System.DirectoryServices.AccountManagement
 
     ''' <summary>A bound connection to a domain controller of the directory file.</summary>
     Public Class PrincipalContext
+        Implements IDisposable
         Friend ReadOnly Entries As New List(Of Dictionary(Of String, List(Of String)))
+        ''' <summary>The domain whose controller answers: the longest domain of the file that the host is or lies under.</summary>
+        Friend ReadOnly Domain As String
 
         Public Sub New(ByVal contextType As ContextType, ByVal name As String, ByVal container As String, ByVal options As ContextOptions, ByVal userName As String, ByVal password As String)
             Dim Entry As Dictionary(Of String, List(Of String)) = Nothing
@@ -46,13 +49,18 @@ Namespace System.DirectoryServices.AccountManagement
             If Not Entries.Exists(Function(Item) Host.Equals(DomainOf(Item), StringComparison.OrdinalIgnoreCase) OrElse Host.EndsWith("." & DomainOf(Item), StringComparison.OrdinalIgnoreCase)) Then
                 Throw New InvalidOperationException("The server is not operational: " & Host)
             End If
+            Domain = Entries.Select(Function(Item) DomainOf(Item)).Where(Function(Item) Host.Equals(Item, StringComparison.OrdinalIgnoreCase) OrElse Host.EndsWith("." & Item, StringComparison.OrdinalIgnoreCase)).OrderByDescending(Function(Item) Item.Length).First()
             Dim Account As String = userName.Substring(userName.IndexOf("\") + 1)
             If Not Entries.Exists(Function(Item) Value(Item, "sAMAccountName").Equals(Account, StringComparison.OrdinalIgnoreCase) AndAlso Value(Item, "userPassword") = password) Then
                 Throw New UnauthorizedAccessException("The user name or password is incorrect.")
             End If
         End Sub
 
-        Private Shared Function DomainOf(ByVal Entry As Dictionary(Of String, List(Of String))) As String
+        Public Sub Dispose() Implements IDisposable.Dispose
+            Entries.Clear()
+        End Sub
+
+        Friend Shared Function DomainOf(ByVal Entry As Dictionary(Of String, List(Of String))) As String
             Return String.Join(".", Value(Entry, "dn").Split(","c).Select(Function(Part) Part.Trim()).Where(Function(Part) Part.StartsWith("DC=", StringComparison.OrdinalIgnoreCase)).Select(Function(Part) Part.Substring(3)))
         End Function
 
@@ -131,9 +139,9 @@ Namespace System.DirectoryServices.AccountManagement
             MyBase.New(Context, Entry)
         End Sub
 
-        ''' <summary>The group whose SID, distinguished name, account name or name is the value.</summary>
+        ''' <summary>The group of the context's domain whose SID, distinguished name, account name or name is the value.</summary>
         Public Shared Function FindByIdentity(ByVal context As PrincipalContext, ByVal identityValue As String) As GroupPrincipal
-            Return context.Find("group", Function(Item) {"objectSid", "dn", "sAMAccountName", "name"}.Any(Function(Attribute) PrincipalContext.Value(Item, Attribute).Equals(identityValue, StringComparison.OrdinalIgnoreCase)))
+            Return context.Find("group", Function(Item) PrincipalContext.DomainOf(Item).Equals(context.Domain, StringComparison.OrdinalIgnoreCase) AndAlso {"objectSid", "dn", "sAMAccountName", "name"}.Any(Function(Attribute) PrincipalContext.Value(Item, Attribute).Equals(identityValue, StringComparison.OrdinalIgnoreCase)))
         End Function
 
         ''' <summary>The entries that the group's member values name, of any class.</summary>

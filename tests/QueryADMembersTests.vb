@@ -27,8 +27,8 @@ Public Class QueryADMembersTests
     Public Sub ListsAGroupsMembers()
         Dim Admin As HttpClient = Site.Client("admin")
 
-        ' Nested groups included, the cycle back to Helpdesk stopped, the computer left out; the child
-        ' domain EMEA wins over its parent CORP.
+        ' Nested groups included, Tier2 through EMEA's own controller and not CORP's, the cycle back to
+        ' Helpdesk stopped, the computer left out; the child domain EMEA wins over its parent CORP.
         Assert.Equal({"Anna Berg (emea\aberg)", "Jane Smith (corp\jsmith)", "Omar Haddad (emea\ohaddad)"},
                      Members(Admin.GetAsync(Site.PageUrl("Helpdesk", "CORP", Site.HelpdeskSid, "corp.example.com")).Result))
         Assert.Equal({"No members found"}, Members(Admin.GetAsync(Site.PageUrl("Empty", "CORP", "S-1-5-21-1000-1000-1000-1201", "corp.example.com")).Result))
