@@ -46,10 +46,10 @@ Namespace System.DirectoryServices.AccountManagement
 
             ' The host answers when it is a domain of the file or a host under one.
             Dim Host As String = name.Split(":"c)(0)
-            If Not Entries.Exists(Function(Item) Host.Equals(DomainOf(Item), StringComparison.OrdinalIgnoreCase) OrElse Host.EndsWith("." & DomainOf(Item), StringComparison.OrdinalIgnoreCase)) Then
+            Domain = Entries.Select(Function(Item) DomainOf(Item)).Where(Function(Item) Host.Equals(Item, StringComparison.OrdinalIgnoreCase) OrElse Host.EndsWith("." & Item, StringComparison.OrdinalIgnoreCase)).OrderByDescending(Function(Item) Item.Length).FirstOrDefault()
+            If Domain Is Nothing Then
                 Throw New InvalidOperationException("The server is not operational: " & Host)
             End If
-            Domain = Entries.Select(Function(Item) DomainOf(Item)).Where(Function(Item) Host.Equals(Item, StringComparison.OrdinalIgnoreCase) OrElse Host.EndsWith("." & Item, StringComparison.OrdinalIgnoreCase)).OrderByDescending(Function(Item) Item.Length).First()
             Dim Account As String = userName.Substring(userName.IndexOf("\") + 1)
             If Not Entries.Exists(Function(Item) Value(Item, "sAMAccountName").Equals(Account, StringComparison.OrdinalIgnoreCase) AndAlso Value(Item, "userPassword") = password) Then
                 Throw New UnauthorizedAccessException("The user name or password is incorrect.")
