@@ -12,41 +12,6 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
     Private Shared initialized As Boolean
     Private Shared fileDependencies As Object
 
-    '''<summary>
-    '''Head1 control.
-    '''</summary>
-    Protected WithEvents Head1 As Global.System.Web.UI.HtmlControls.HtmlHead
-
-    '''<summary>
-    '''litHead control.
-    '''</summary>
-    Protected WithEvents litHead As Global.System.Web.UI.WebControls.Literal
-
-    '''<summary>
-    '''Image2 control.
-    '''</summary>
-    Protected WithEvents Image2 As Global.System.Web.UI.WebControls.Image
-
-    '''<summary>
-    '''CloseButton control.
-    '''</summary>
-    Protected WithEvents CloseButton As Global.System.Web.UI.WebControls.LinkButton
-
-    '''<summary>
-    '''FQDN control.
-    '''</summary>
-    Protected WithEvents FQDN As Global.System.Web.UI.WebControls.TextBox
-
-    '''<summary>
-    '''DomainControllerFQDN control.
-    '''</summary>
-    Protected WithEvents DomainControllerFQDN As Global.System.Web.UI.WebControls.TextBox
-
-    '''<summary>
-    '''form1 control.
-    '''</summary>
-    Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
-
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/admin/passwordresetportal/securitygroups/queryadmembers.aspx"
         If Not initialized Then
@@ -93,7 +58,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildlitHead() As Literal
         Dim literalControl As New Literal()
-        MyBase.litHead = literalControl
+        litHead = literalControl
         literalControl.ID = "litHead"
         Return literalControl
     End Function
@@ -186,7 +151,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildHead1() As HtmlHead
         Dim head As New HtmlHead("head")
-        MyBase.Head1 = head
+        Head1 = head
         head.ID = "Head1"
         Dim link As HtmlLink = BuildStyleSheetLink()
         Dim scripts As LiteralControl
@@ -256,7 +221,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildImage2() As System.Web.UI.WebControls.Image
         Dim titleImage As New System.Web.UI.WebControls.Image()
-        MyBase.Image2 = titleImage
+        Image2 = titleImage
         titleImage.ApplyStyleSheetSkin(Me)
         titleImage.ID = "Image2"
         titleImage.ImageUrl = "~/images/black-user-accounts-16.png"
@@ -312,7 +277,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildCloseButton() As LinkButton
         Dim button As New LinkButton()
-        MyBase.CloseButton = button
+        CloseButton = button
         button.ApplyStyleSheetSkin(Me)
         button.ID = "CloseButton"
         button.CssClass = "stLink2"
@@ -375,7 +340,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildFQDN() As TextBox
         Dim textBox As New TextBox()
-        MyBase.FQDN = textBox
+        FQDN = textBox
         textBox.ApplyStyleSheetSkin(Me)
         textBox.ID = "FQDN"
         CType(textBox, IAttributeAccessor).SetAttribute("style", "display: none;")
@@ -389,7 +354,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function BuildDomainControllerFQDN() As TextBox
         Dim textBox As New TextBox()
-        MyBase.DomainControllerFQDN = textBox
+        DomainControllerFQDN = textBox
         textBox.ApplyStyleSheetSkin(Me)
         textBox.ID = "DomainControllerFQDN"
         CType(textBox, IAttributeAccessor).SetAttribute("style", "display: none;")
@@ -403,7 +368,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
 
     Private Function Buildform1() As HtmlForm
         Dim form As New HtmlForm()
-        MyBase.form1 = form
+        form1 = form
         form.ID = "form1"
         Dim formStart As LiteralControl = BuildFormStart()
         Dim domainControllerBox As TextBox
