@@ -10,7 +10,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
     Implements System.Web.SessionState.IRequiresSessionState
 
     Private Shared initialized As Boolean
-    Private Shared fileDependencies As Object
+    Private Shared wrappedFileDependencies As Object
 
     Public Sub New()
         Me.AppRelativeVirtualPath = "~/admin/passwordresetportal/securitygroups/queryadmembers.aspx"
@@ -18,7 +18,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
             Dim dependencies As String() = New String(1) {}
             dependencies(0) = "~/admin/passwordresetportal/securitygroups/queryadmembers.aspx"
             dependencies(1) = "~/admin/passwordresetportal/securitygroups/queryadmembers.aspx.vb"
-            fileDependencies = GetWrappedFileDependencies(dependencies)
+            wrappedFileDependencies = GetWrappedFileDependencies(dependencies)
             initialized = True
         End If
         Server.ScriptTimeout = 30000000
@@ -434,7 +434,7 @@ Public Class admin_passwordresetportal_securitygroups_queryadmembers_aspx
     Protected Overrides Sub FrameworkInitialize()
         MyBase.FrameworkInitialize()
         BuildControlTree(Me)
-        AddWrappedFileDependencies(fileDependencies)
+        AddWrappedFileDependencies(wrappedFileDependencies)
         Request.ValidateInput()
     End Sub
 
