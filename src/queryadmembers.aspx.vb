@@ -57,7 +57,6 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
     Public Sub QueryADDomains()
 
         Dim DataTable As New DataTable
-        Dim strSQL As String = ""
 
         DataTable = PasswordResetPortal.ActiveDirectory.QueryADDomainByNetBIOSName(Request.QueryString("NetBIOSDomainName"))
 
@@ -103,8 +102,6 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
                 For Each Principal As Principal In SecurityGroupName.GetMembers()
 
                     Dim strEmailAddress As String
-                    Dim strFirstName As String
-                    Dim strLastName As String
                     Dim strDisplayName As String
                     Dim strNetBiosDomain As String = ""
 
@@ -116,11 +113,8 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
 
                         If Not (Usr Is Nothing) Then
                             strDisplayName = Usr.DisplayName
-                            strFirstName = Usr.GivenName
-                            strLastName = Usr.Surname
                             strEmailAddress = Usr.EmailAddress
 
-                            strNetBiosDomain = ""
                             strNetBiosDomain = PasswordResetPortal.ActiveDirectory.GetUsersDomainNetBIOSFromDistinguishedName(AllDomainsDataTable, Usr.SamAccountName, Principal.DistinguishedName.ToString(), Session("PrivilegedAccountUserName").ToString(), Session("PrivilegedAccountPassword").ToString())
 
                             If (strNetBiosDomain = "") Then

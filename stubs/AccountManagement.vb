@@ -174,18 +174,6 @@ Namespace System.DirectoryServices.AccountManagement
             End Get
         End Property
 
-        Public ReadOnly Property GivenName As String
-            Get
-                Return Value("givenName")
-            End Get
-        End Property
-
-        Public ReadOnly Property Surname As String
-            Get
-                Return Value("sn")
-            End Get
-        End Property
-
         Public ReadOnly Property EmailAddress As String
             Get
                 Return Value("mail")
