@@ -95,11 +95,11 @@ Partial Class admin_passwordresetportal_securitygroups_queryadmembers
             Dim Context As New PrincipalContext(ContextType.Domain, strFQDN + ":636", Nothing, ContextOptions.Negotiate Or ContextOptions.SecureSocketLayer, Session("PrivilegedAccountUserName").ToString(), Session("PrivilegedAccountPassword").ToString())
             ' If the SID is not found, nothing is listed, and Page_Load shows the "No members
             ' found" placeholder.
-            Dim SecurityGroupName As GroupPrincipal = GroupPrincipal.FindByIdentity(Context, ObjectSID)
+            Dim SecurityGroup As GroupPrincipal = GroupPrincipal.FindByIdentity(Context, ObjectSID)
 
-            If Not (SecurityGroupName Is Nothing) Then
+            If Not (SecurityGroup Is Nothing) Then
 
-                For Each Principal As Principal In SecurityGroupName.GetMembers()
+                For Each Principal As Principal In SecurityGroup.GetMembers()
 
                     Dim strEmailAddress As String
                     Dim strDisplayName As String
